@@ -1,4 +1,4 @@
-Imports EvlarelSMARTMonitorLib
+Imports SpiffSMARTMonitorLib
 Imports System.IO
 Imports System.Runtime.Serialization.Formatters.Binary
 
@@ -19,7 +19,14 @@ Public Class TCPSession
 
 #End Region
 
-    
+    Public Sub New(ByVal colInboundHistoryItems As Collection, ByVal tcpClient As System.Net.Sockets.TcpClient, ByVal AppName As String, ByVal frmParent As Object)
+        _colInboundHistoryItems = colInboundHistoryItems
+        _clientSocket = tcpClient.Client
+        _Stream = tcpClient.GetStream()
+        _AppName = AppName
+        _frmParent = frmParent
+    End Sub
+
 #Region "Private Functions"
 
 

@@ -239,6 +239,10 @@ Public Class frmSpiffSMARTMonitorMain
 
         oFeatures.AddFeatureIfNotExist("UniqueGUID|5E265D29-4D40-4411-BC6A-D4743550ED1D||0|Item Forwarding|Not Activated|FailureOrPendingReason|Key|User|Timestamp")
 
+        'Create the image lists' handles first, as Windows does with the list views: Mono keeps an image added
+        'before then by reference, and the loop disposes each one it adds
+        Dim hSmallImages As IntPtr = ilSmallImages.Handle
+        Dim hLargeImages As IntPtr = ilLargeImages.Handle
         For Each oImage As Image In ImageList1.Images
             Dim bm As New Bitmap(oImage.Width, oImage.Height)
             Dim gr As Graphics = Graphics.FromImage(bm)
