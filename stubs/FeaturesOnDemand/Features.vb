@@ -64,7 +64,11 @@ Public Class Features
         Dim lblResult As New Label
         lblResult.AutoSize = True
         AddHandler btnActivate.Click, Sub() lblResult.Text = "The activation key """ + txtKey.Text + """ was refused."
-        pnlKey.Controls.AddRange(New Control() {txtKey, btnActivate, lblResult})
+        Dim btnClose As New Button
+        btnClose.Text = "Close"
+        btnClose.DialogResult = DialogResult.Cancel
+        frm.CancelButton = btnClose
+        pnlKey.Controls.AddRange(New Control() {txtKey, btnActivate, btnClose, lblResult})
 
         frm.Controls.Add(lvFeatures)
         frm.Controls.Add(pnlKey)

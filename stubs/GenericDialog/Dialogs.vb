@@ -43,6 +43,7 @@ Public Class Dialogs
         Dim txtText As New TextBox
         txtText.Multiline = True
         txtText.ReadOnly = True
+        txtText.TabStop = False
         txtText.ScrollBars = ScrollBars.Vertical
         txtText.Dock = DockStyle.Fill
         txtText.Text = sText.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
