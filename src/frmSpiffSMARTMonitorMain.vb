@@ -276,7 +276,8 @@ Public Class frmSpiffSMARTMonitorMain
 
         For Each sCmd As String In My.Application.CommandLineArgs
             If sCmd.ToUpper = "-MIN" Then
-                Me.WindowState = FormWindowState.Minimized
+                'Minimize once the form is shown: Mono hangs recreating the handle (ShowInTaskbar) while it is first shown
+                Me.BeginInvoke(New MethodInvoker(Sub() Me.WindowState = FormWindowState.Minimized))
                 Exit For
             End If
         Next
@@ -427,7 +428,7 @@ ExitNow:
         For Each oMachine As Machine In colMachines
             'Heartbeat info
             Dim dtCheck As DateTime = Now
-            oMachine.LastHistoryAddedMinutesAgo = (Now - oMachine.TimestampLastHistoryAdded).Minutes
+            oMachine.LastHistoryAddedMinutesAgo = Int((Now - oMachine.TimestampLastHistoryAdded).TotalMinutes)
             If My.Settings.AlarmOnNoContact Then
                 If oMachine.LastHistoryAddedMinutesAgo >= My.Settings.NoContactAlarmMinutes Then
                     If Not oMachine.HasNoContactAlarm Then

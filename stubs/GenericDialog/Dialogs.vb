@@ -57,7 +57,10 @@ Public Class Dialogs
             tmrTimeout.Start()
         End If
 
-        frm.ShowDialog(TryCast(oOwner, IWin32Window))
+        'A message must be seen: Mono hides a dialog whose owner is minimized
+        Dim frmOwner As Form = TryCast(oOwner, Form)
+        If frmOwner IsNot Nothing AndAlso frmOwner.WindowState = FormWindowState.Minimized Then frmOwner = Nothing
+        frm.ShowDialog(frmOwner)
         tmrTimeout.Dispose()
         frm.Dispose()
         Return sResult
