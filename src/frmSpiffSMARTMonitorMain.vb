@@ -236,6 +236,10 @@ Public Class frmSpiffSMARTMonitorMain
         End Try
     End Sub
     Private Sub frmSpiffSMARTMonitorMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        'Windows raises Load once; Mono raises it again when ShowInTaskbar recreates the window
+        Static bLoaded As Boolean
+        If bLoaded Then Exit Sub
+        bLoaded = True
 
         oFeatures.AddFeatureIfNotExist("UniqueGUID|5E265D29-4D40-4411-BC6A-D4743550ED1D||0|Item Forwarding|Not Activated|FailureOrPendingReason|Key|User|Timestamp")
 

@@ -199,7 +199,7 @@ Public Class SMARTMonitorService
     End Sub
 
     'Sends one message on its own connection and returns the answer, or Nothing once the other side has closed
-    Private Function Send(ByVal sMachineName As String, ByVal nPort As Integer, ByVal oMessage As Object) As Object
+    Public Shared Function Send(ByVal sMachineName As String, ByVal nPort As Integer, ByVal oMessage As Object) As Object
         Dim oAddress As IPAddress = Utility.GetIPAddressByMachineName(sMachineName, Utility.IPAddressPreference.IPv4ElseIPv6)
         Using oClient As New TcpClient(oAddress.AddressFamily)
             oClient.ReceiveTimeout = 30000
