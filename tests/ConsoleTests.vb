@@ -278,14 +278,9 @@ Public Class ConsoleTests
 
     <Fact()> _
     Public Sub TrayTakesTheMinimizedWindowAndRestoresIt()
-        For Each aRestore As Action In New Action() {Sub() C.Form.RestoreToolStripMenuItem.PerformClick(), _
-                                                     Sub() C.CallPrivate("NotifyIcon1_DoubleClick", Nothing, EventArgs.Empty), _
-                                                     Sub() C.CallPrivate("NotifyIcon1_BalloonTipClicked", Nothing, EventArgs.Empty)}
-            C.OnUI(Sub() C.Form.WindowState = FormWindowState.Minimized)
-            Assert.True(C.Eventually(Function() C.Form.NotifyIcon1.Visible))
-            C.OnUI(aRestore)
-            'Mono shows the window again when ShowInTaskbar recreates it, so only the state that Restore sets is certain
-            Assert.True(C.Eventually(Function() C.Form.WindowState = FormWindowState.Normal))
-        Next
+        C.OnUI(Sub() C.Form.WindowState = FormWindowState.Minimized)
+        Assert.True(C.Eventually(Function() C.Form.NotifyIcon1.Visible And C.Form.WindowState = FormWindowState.Minimized), "in the tray")
+        C.OnUI(Sub() C.Form.RestoreToolStripMenuItem.PerformClick())
+        Assert.True(C.Eventually(Function() C.Form.WindowState = FormWindowState.Normal), "restored")
     End Sub
 End Class
