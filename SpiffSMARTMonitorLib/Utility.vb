@@ -99,9 +99,10 @@ End Class
 Public Class DeserializationBinder
     Inherits SerializationBinder
 
+    Private Shared ReadOnly reLibrary As New Regex("SpiffSMARTMonitorLib, Version=[^,\]]*, Culture=[^,\]]*, PublicKeyToken=[^,\]]*")
+
     Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
         Dim sThisAssembly As String = GetType(DeserializationBinder).Assembly.FullName
-        Dim reLibrary As New Regex("SpiffSMARTMonitorLib, Version=[^,\]]*, Culture=[^,\]]*, PublicKeyToken=[^,\]]*")
         Return Type.GetType(reLibrary.Replace(typeName, sThisAssembly) + ", " + reLibrary.Replace(assemblyName, sThisAssembly))
     End Function
 End Class
