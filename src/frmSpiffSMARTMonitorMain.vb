@@ -1034,6 +1034,12 @@ ExitNow:
         If WindowState = FormWindowState.Minimized Then
             NotifyIcon1.Visible = True
             ShowInTaskbar = False
+            'Mono recreates the window for ShowInTaskbar and drops its minimized mark (_NET_WM_STATE_HIDDEN), so that
+            'WindowState reads Normal while it is iconic: have the window manager restore it and minimize it again
+            If WindowState = FormWindowState.Normal Then
+                Activate()
+                WindowState = FormWindowState.Minimized
+            End If
         Else
             NotifyIcon1.Visible = False
             ShowInTaskbar = True
@@ -1041,9 +1047,14 @@ ExitNow:
     End Sub
     Private Sub NotifyIcon1_BalloonTipClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NotifyIcon1.BalloonTipClicked
         WindowState = FormWindowState.Normal
+        'Mono: read WindowState back, as in RestoreToolStripMenuItem_Click
+        Dim eWindowState As FormWindowState = WindowState
     End Sub
     Private Sub RestoreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RestoreToolStripMenuItem.Click
         WindowState = FormWindowState.Normal
+        'Mono takes the new WindowState at once and so raises no SizeChanged when the window manager restores the
+        'window, unless WindowState is read back first: it reads Minimized again until the window is restored
+        Dim eWindowState As FormWindowState = WindowState
     End Sub
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         Me.Close()
@@ -1053,6 +1064,8 @@ ExitNow:
     End Sub
     Private Sub NotifyIcon1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotifyIcon1.DoubleClick
         WindowState = FormWindowState.Normal
+        'Mono: read WindowState back, as in RestoreToolStripMenuItem_Click
+        Dim eWindowState As FormWindowState = WindowState
     End Sub
     Private Sub PreferencesToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreferencesToolStripMenuItem1.Click
 

@@ -38,7 +38,7 @@ Public Class ConsoleFixture
         Loop
         StartQuestion = Answer("PLEASE READ", "OK")
         Assert.True(Eventually(Function() Machine(SecondMachine) IsNot Nothing And Machine(Environment.MachineName) IsNot Nothing))
-        StartInTray = OnUI(Function() Form.NotifyIcon1.Visible And Not Form.ShowInTaskbar)
+        StartInTray = OnUI(Function() Form.NotifyIcon1.Visible And Not Form.ShowInTaskbar And Form.WindowState = FormWindowState.Minimized)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -278,9 +278,13 @@ Public Class ConsoleTests
 
     <Fact()> _
     Public Sub TrayTakesTheMinimizedWindowAndRestoresIt()
-        C.OnUI(Sub() C.Form.WindowState = FormWindowState.Minimized)
-        Assert.True(C.Eventually(Function() C.Form.NotifyIcon1.Visible And C.Form.WindowState = FormWindowState.Minimized), "in the tray")
-        C.OnUI(Sub() C.Form.RestoreToolStripMenuItem.PerformClick())
-        Assert.True(C.Eventually(Function() C.Form.WindowState = FormWindowState.Normal), "restored")
+        For Each sRestore As String In New String() {"RestoreToolStripMenuItem_Click", "NotifyIcon1_DoubleClick", "NotifyIcon1_BalloonTipClicked"}
+            C.OnUI(Sub() C.Form.WindowState = FormWindowState.Minimized)
+            Assert.True(C.Eventually(Function() C.Form.NotifyIcon1.Visible And C.Form.WindowState = FormWindowState.Minimized), "in the tray")
+            C.CallPrivate(sRestore, C.Form, EventArgs.Empty)
+            'what SizeChanged does on a restore (WindowState alone reads Normal with the window still in the tray under
+            'Mono), and WindowState read only after it: an earlier read would do the handler's own Mono step for it
+            Assert.True(C.Eventually(Function() C.Form.ShowInTaskbar AndAlso Not C.Form.NotifyIcon1.Visible AndAlso C.Form.WindowState = FormWindowState.Normal), sRestore)
+        Next
     End Sub
 End Class
