@@ -59,12 +59,15 @@ Public Class Utility
         For Each oSetting As CustomAlarmSetting In colCustomMachineAlarms
             If String.Compare(oSetting.MachineName, oHistoryItem.MachineName, True) <> 0 Then Continue For
 
-            For Each oMachineAttribute As MachineInformation.MachineAttribute In oHistoryItem.MachineInfo.Attributes
-                If oMachineAttribute.UniqueID = oSetting.UniqueID Then
-                    oMachineAttribute.Threshold = oSetting.Threshold
-                    oMachineAttribute.CustomAlarmSetting = True
-                End If
-            Next
+            'an item may come without machine information
+            If oHistoryItem.MachineInfo IsNot Nothing Then
+                For Each oMachineAttribute As MachineInformation.MachineAttribute In oHistoryItem.MachineInfo.Attributes
+                    If oMachineAttribute.UniqueID = oSetting.UniqueID Then
+                        oMachineAttribute.Threshold = oSetting.Threshold
+                        oMachineAttribute.CustomAlarmSetting = True
+                    End If
+                Next
+            End If
             For Each oPhysicalDisk As DriveInformation.PhysicalDisk In oHistoryItem.DriveInfo.PhysicalDiskItems
                 For Each oSMARTAttribute As DriveInformation.SMARTAttribute In oPhysicalDisk.SMART
                     If oSMARTAttribute.UniqueID = oSetting.UniqueID Then oSMARTAttribute.Threshold = oSetting.Threshold
@@ -95,14 +98,29 @@ Public Class CustomAlarmSetting
     End Property
 End Class
 
-'Binds the type names that arrive to this library's types, whatever version of the library sent them
+'Binds the type names that arrive to this library's types, whatever version of the library sent them, and refuses
+'every type that the console and the service do not send each other
 Public Class DeserializationBinder
     Inherits SerializationBinder
 
     Private Shared ReadOnly reLibrary As New Regex("SpiffSMARTMonitorLib, Version=[^,\]]*, Culture=[^,\]]*, PublicKeyToken=[^,\]]*")
+    'What holds this library's items and the commands on the wire, besides this library's own types
+    Private Shared ReadOnly sFrameworkCollections() As String = {"System.Collections.Generic.List`1", "System.Collections.Generic.Dictionary`2", "System.Collections.Generic.KeyValuePair`2", "System.Collections.Generic.GenericEqualityComparer`1"}
+    Private Shared ReadOnly oFrameworkValues() As Type = {GetType(Object), GetType(String), GetType(Date), GetType(Decimal), GetType(Collection)}
 
     Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
         Dim sThisAssembly As String = GetType(DeserializationBinder).Assembly.FullName
-        Return Type.GetType(reLibrary.Replace(typeName, sThisAssembly) + ", " + reLibrary.Replace(assemblyName, sThisAssembly))
+        Dim oType As Type = Type.GetType(reLibrary.Replace(typeName, sThisAssembly) + ", " + reLibrary.Replace(assemblyName, sThisAssembly))
+        If oType Is Nothing OrElse Not IsSentOnTheWire(oType) Then Throw New SerializationException("Not a type of this wire: " + typeName)
+        Return oType
+    End Function
+
+    Private Shared Function IsSentOnTheWire(ByVal oType As Type) As Boolean
+        If oType.IsArray Then Return IsSentOnTheWire(oType.GetElementType)
+        If oType.IsGenericType Then
+            Return oType.Assembly Is GetType(Object).Assembly AndAlso Array.IndexOf(sFrameworkCollections, oType.GetGenericTypeDefinition.FullName) >= 0 AndAlso _
+                   Array.TrueForAll(oType.GetGenericArguments, AddressOf IsSentOnTheWire)
+        End If
+        Return oType.Assembly Is GetType(DeserializationBinder).Assembly OrElse oType.IsPrimitive OrElse Array.IndexOf(oFrameworkValues, oType) >= 0
     End Function
 End Class

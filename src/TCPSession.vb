@@ -63,6 +63,9 @@ Public Class TCPSession
         End Try
 
         Try
+            'closed here too when the request failed above
+            _Stream.Close()
+            _clientSocket.Close()
             _Stream = Nothing
             _clientSocket = Nothing
         Catch ex As Exception

@@ -34,6 +34,8 @@ Public Class frmSpiffSMARTMonitorMain
         Dim tcpClientLocal As TcpClient
         While 1 = 1
             Try
+                'so that the catch closes no connection that an earlier session holds
+                tcpClientLocal = Nothing
                 tcpClientLocal = tcpListenerLocal.AcceptTcpClient
                 Dim oSession As New TCPSession(colInboundHistoryItems, _
                                                tcpClientLocal, _
@@ -844,8 +846,8 @@ ExitNow:
 
         'FIND SMART ATTRIBUTE
         For Each oHistoryItem As HistoryItem In oMachine.colDriveInfoHistory
-            'DISPLAY THE ATTRIBUTES FOR THIS MACHINE
-            For Each oSMARTAttribute As MachineInformation.MachineAttribute In oHistoryItem.MachineInfo.Attributes
+            'DISPLAY THE ATTRIBUTES FOR THIS MACHINE, NONE WHEN THE ITEM CAME WITHOUT MACHINE INFORMATION
+            For Each oSMARTAttribute As MachineInformation.MachineAttribute In If(oHistoryItem.MachineInfo IsNot Nothing, oHistoryItem.MachineInfo.Attributes, New List(Of MachineInformation.MachineAttribute))
                 If Me.SelectedSmartAttributeID = "" + oSMARTAttribute.ID.ToString Then
 
                     'ITERATE BY SET OF ITEMS
@@ -1365,10 +1367,11 @@ ExitNow:
     End Sub
     Private Function SendCommandsToServiceByMachineName(ByVal sMachine As String, ByVal dictCommands As Dictionary(Of String, Object)) As Dictionary(Of String, Object)
         Dim dictResponse As Dictionary(Of String, Object) = Nothing
+        Dim oClient As TcpClient = Nothing
         Try
             If dictCommands Is Nothing Then Return dictResponse
 
-            Dim oClient As New TcpClient
+            oClient = New TcpClient
             oClient.ReceiveTimeout = 30000
             oClient.SendTimeout = 30000
             Dim oEndPointClient As New IPEndPoint(SpiffSMARTMonitorLib.Utility.GetIPAddressByMachineName(sMachine, SpiffSMARTMonitorLib.Utility.IPAddressPreference.IPv4ElseIPv6), 24857)
@@ -1392,6 +1395,8 @@ ExitNow:
                 End If
             End If
         Catch ex As Exception
+            If oClient IsNot Nothing Then oClient.Close()
+            Status("Data collection service did not answer")
         End Try
         Return dictResponse
     End Function

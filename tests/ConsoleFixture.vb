@@ -60,11 +60,15 @@ Public Class ConsoleFixture
     'True once the condition holds on the console's thread, False after 30 s
     Public Function Eventually(ByVal fCondition As Func(Of Boolean)) As Boolean
         Dim tmEnd As Date = Now.AddSeconds(30)
-        Do Until OnUI(fCondition)
+        Do
+            Try
+                If OnUI(fCondition) Then Return True
+            Catch ex As InvalidOperationException
+                'Mono recreates the window for ShowInTaskbar, and takes no Invoke until it has its new handle
+            End Try
             If Now > tmEnd Then Return False
             Thread.Sleep(100)
         Loop
-        Return True
     End Function
 
     Public Function Field(ByVal sName As String) As Object

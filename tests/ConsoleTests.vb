@@ -99,6 +99,16 @@ Public Class ConsoleTests
         Dim sChart As String = C.OnUI(Function() C.Form.Chart1.Text)
         Assert.Contains("Machine " + ThisMachine + " Physical Drive 0 Attribute 194 Temperature", sChart)
         Assert.Contains("Raw Word 1: 36", sChart)
+
+        'an item without machine information: its disks are still listed and charted
+        Dim oItem As HistoryItem = LibraryTests.NewItem("TESTNOMACHINEINFO", 85, 100)
+        oItem.MachineInfo = Nothing
+        C.Push(oItem)
+        C.Click(C.Form.ListViewMachines, "TESTNOMACHINEINFO", MouseButtons.Left)
+        Assert.True(C.Eventually(Function() C.Row(C.Form.ListView1, "00-194") IsNot Nothing AndAlso C.Row(C.Form.ListView1, "CPU") Is Nothing))
+        C.Click(C.Form.ListView1, "00-194", MouseButtons.Left)
+        Assert.Contains("Machine TESTNOMACHINEINFO Physical Drive 0 Attribute 194 Temperature", C.OnUI(Function() C.Form.Chart1.Text))
+        Forget("TESTNOMACHINEINFO")
     End Sub
 
     <Fact()> _

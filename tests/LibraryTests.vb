@@ -63,6 +63,12 @@ Public Class LibraryTests
         Assert.True(oItem.MachineInfo.Attributes(0).CustomAlarmSetting)
         Assert.True(oItem.HasSMARTAdvisory And oItem.HasSMARTPreFailure)
         Assert.StartsWith("Machine-CPU|PhysicalDisk-TESTDISK-SN1-005|", oItem.AlarmFingerprint)
+
+        'an item without machine information still takes its disks' custom alarms
+        Dim oNoMachineInfo As HistoryItem = NewItem("M", 85, 100)
+        oNoMachineInfo.MachineInfo = Nothing
+        Utility.ProcessCustomAlarmSettings(colAlarms, oNoMachineInfo)
+        Assert.True(oNoMachineInfo.HasSMARTPreFailure)
     End Sub
 
     <Fact()> _
@@ -94,6 +100,14 @@ Public Class LibraryTests
         Assert.Equal("M", oItem.MachineName)
         Assert.True(oItem.HasSMARTPreFailure)
         Assert.Equal("1.0", CType(oItem.colReceivers(1), HistoryItemRouteItem).AppVersion)
+
+        'a type that the console and the service do not send each other is refused
+        Dim dictCommands As New Dictionary(Of String, Object)
+        dictCommands.Add("VERSION", New Version(1, 0))
+        Dim oOther As New MemoryStream
+        bf.Serialize(oOther, dictCommands)
+        oOther.Position = 0
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() bf.Deserialize(oOther))
     End Sub
 
     <Fact()> _
