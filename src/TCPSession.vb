@@ -55,15 +55,12 @@ Public Class TCPSession
                 bfOut.Serialize(_Stream, _dictResponse)
                 _Stream.Flush()
             End If
-
-            _Stream.Close()
-            _clientSocket.Close()
         Catch ex As Exception
 
         End Try
 
         Try
-            'closed here too when the request failed above
+            'closed whether the request succeeded or failed
             _Stream.Close()
             _clientSocket.Close()
             _Stream = Nothing
