@@ -93,7 +93,7 @@ Public Class TCPSession
                                                      15, _
                                                      True)
 
-                            If "YES" = sResponse.ToString.ToUpper Then
+                            If "YES" = sResponse.ToUpper Then
                                 dictReturn.Add("YES", Nothing)
                             End If
                     End Select

@@ -152,7 +152,6 @@ Public Class frmSpiffSMARTMonitorMain
         Try
             oServiceController.ServiceName = sServicename
             Dim stat As System.ServiceProcess.ServiceControllerStatus = oServiceController.Status
-            stat = ServiceProcess.ServiceControllerStatus.Running
 
         Catch ex As Exception
             bFound = False
@@ -433,7 +432,6 @@ ExitNow:
     Private Sub CalcAlarmsForAllMachines()
         For Each oMachine As Machine In colMachines
             'Heartbeat info
-            Dim dtCheck As DateTime = Now
             oMachine.LastHistoryAddedMinutesAgo = Int((Now - oMachine.TimestampLastHistoryAdded).TotalMinutes)
             If My.Settings.AlarmOnNoContact Then
                 If oMachine.LastHistoryAddedMinutesAgo >= My.Settings.NoContactAlarmMinutes Then
@@ -570,10 +568,6 @@ ExitNow:
             Dim oMachine As Machine = colMachines(SelectedMachineName)
             Dim oCurrentHistoryItem As HistoryItem = oMachine.colDriveInfoHistory.Item(oMachine.colDriveInfoHistory.Count)
 
-            Dim bHasSmartAdvisory As Boolean
-            Dim bHasSmartPreFailure As Boolean
-            Dim bHasCAAttributeAlarm As Boolean
-
             ListView1.Groups.Clear()
             ListView1.Items.Clear()
 
@@ -623,9 +617,9 @@ ExitNow:
                         End If
                     End If
 
-                    itmAttribute.SubItems.Add(CType(oMachineAttribute.RawWord1, UInt32).ToString)
-                    itmAttribute.SubItems.Add(CType(oMachineAttribute.RawWord2, UInt32).ToString)
-                    itmAttribute.SubItems.Add(CType(oMachineAttribute.RawWord3, UInt32).ToString)
+                    itmAttribute.SubItems.Add(oMachineAttribute.RawWord1.ToString)
+                    itmAttribute.SubItems.Add(oMachineAttribute.RawWord2.ToString)
+                    itmAttribute.SubItems.Add(oMachineAttribute.RawWord3.ToString)
                     itmAttribute.SubItems.Add("")
 
                     itmAttribute.Group = ListView1.Groups("Machine" + oMachine.MachineName)
@@ -783,9 +777,9 @@ ExitNow:
                                     itmAttribute.SubItems.Add(oSMARTAttribute.Threshold.ToString)
                                 End If
 
-                                itmAttribute.SubItems.Add(CType(oSMARTAttribute.RawWord1, UInt32).ToString)
-                                itmAttribute.SubItems.Add(CType(oSMARTAttribute.RawWord2, UInt32).ToString)
-                                itmAttribute.SubItems.Add(CType(oSMARTAttribute.RawWord3, UInt32).ToString)
+                                itmAttribute.SubItems.Add(oSMARTAttribute.RawWord1.ToString)
+                                itmAttribute.SubItems.Add(oSMARTAttribute.RawWord2.ToString)
+                                itmAttribute.SubItems.Add(oSMARTAttribute.RawWord3.ToString)
                                 itmAttribute.SubItems.Add(oSMARTAttribute.Raw.ToString)
 
                                 itmAttribute.Group = ListView1.Groups("PhysicalDisk" + oPhysicalDrive.DiskNumber.ToString)
@@ -873,9 +867,9 @@ ExitNow:
                     End If
 
                     sChartCategories += "<category label='" + oHistoryItem.Timestamp.ToShortTimeString + "' />"
-                    sChartDataset1 += "<set value='" + CType(oSMARTAttribute.RawWord1, UInt32).ToString + "' />"
-                    sChartDataset2 += "<set value='" + CType(oSMARTAttribute.RawWord2, UInt32).ToString + "' />"
-                    sChartDataset3 += "<set value='" + CType(oSMARTAttribute.RawWord3, UInt32).ToString + "' />"
+                    sChartDataset1 += "<set value='" + oSMARTAttribute.RawWord1.ToString + "' />"
+                    sChartDataset2 += "<set value='" + oSMARTAttribute.RawWord2.ToString + "' />"
+                    sChartDataset3 += "<set value='" + oSMARTAttribute.RawWord3.ToString + "' />"
                     Exit For
                 End If
             Next
@@ -912,9 +906,9 @@ ExitNow:
 
                         sChartCategories += "<category label='" + oHistoryItem.Timestamp.ToShortTimeString + "' />"
 
-                        sChartDataset1 += "<set value='" + CType(oSMARTAttribute.RawWord1, UInt32).ToString + "' />"
-                        sChartDataset2 += "<set value='" + CType(oSMARTAttribute.RawWord2, UInt32).ToString + "' />"
-                        sChartDataset3 += "<set value='" + CType(oSMARTAttribute.RawWord3, UInt32).ToString + "' />"
+                        sChartDataset1 += "<set value='" + oSMARTAttribute.RawWord1.ToString + "' />"
+                        sChartDataset2 += "<set value='" + oSMARTAttribute.RawWord2.ToString + "' />"
+                        sChartDataset3 += "<set value='" + oSMARTAttribute.RawWord3.ToString + "' />"
                         Exit For
                     End If
                 Next
@@ -1213,8 +1207,7 @@ ExitNow:
         Try
             Dim oLVI As ListViewItem = ListViewMachines.GetItemAt(e.X, e.Y)
             If oLVI IsNot Nothing Then
-                Dim sMachineName As String = oLVI.Text
-                SelectedMachineName = sMachineName
+                SelectedMachineName = oLVI.Text
                 SelectedSmartAttributeID = ""
                 UpdateSMART()
                 If e.Button = Windows.Forms.MouseButtons.Right Then
@@ -1349,7 +1342,6 @@ ExitNow:
     End Sub
     Private Sub ShowHiddenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowHiddenToolStripMenuItem.Click
         Dim dictCommands As Dictionary(Of String, Object)
-        Dim dictResponse As Dictionary(Of String, Object)
 
         Try
             dictCommands = New Dictionary(Of String, Object)
@@ -1451,7 +1443,6 @@ ExitNow:
                 If kvp.Key.StartsWith("MACHINESTATUS") Then
                     Dim oStatus As SpiffSMARTMonitorLib.MachineStatus = kvp.Value
                     Try
-                        Dim bNoContactAlarm As Boolean
                         If Not colMachines.Contains(oStatus.MachineName) Then
                             Try
                                 Dim oMachine As New Machine
