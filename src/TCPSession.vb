@@ -44,15 +44,15 @@ Public Class TCPSession
                 _colInboundHistoryItems.Add(oHistoryItem)
 
             ElseIf sHeader.StartsWith("DICTIONARY") Then
-                Dim _oCommandDict As Dictionary(Of String, Object)
-                _oCommandDict = CType(objCommand, Dictionary(Of String, Object))
+                Dim dictCommand As Dictionary(Of String, Object)
+                dictCommand = CType(objCommand, Dictionary(Of String, Object))
 
                 'Something just called us
-                Dim _dictResponse As Dictionary(Of String, Object)
-                _dictResponse = ProcessCommand(_oCommandDict)
+                Dim dictResponse As Dictionary(Of String, Object)
+                dictResponse = ProcessCommand(dictCommand)
 
                 Dim bfOut As New BinaryFormatter
-                bfOut.Serialize(_Stream, _dictResponse)
+                bfOut.Serialize(_Stream, dictResponse)
                 _Stream.Flush()
             End If
         Catch ex As Exception

@@ -51,7 +51,7 @@ Partial Class frmSpiffSMARTMonitorMain
         Me.colID = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
         Me.colDescription = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
         Me.colStatus = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
-        Me.volValue = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
+        Me.colValue = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
         Me.colWorst = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
         Me.colThreshold = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
         Me.colRaw1 = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
@@ -292,7 +292,7 @@ Partial Class frmSpiffSMARTMonitorMain
         '
         'ListView1
         '
-        Me.ListView1.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colID, Me.colDescription, Me.colStatus, Me.volValue, Me.colWorst, Me.colThreshold, Me.colRaw1, Me.colRaw2, Me.colRaw3, Me.colRaw64})
+        Me.ListView1.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colID, Me.colDescription, Me.colStatus, Me.colValue, Me.colWorst, Me.colThreshold, Me.colRaw1, Me.colRaw2, Me.colRaw3, Me.colRaw64})
         Me.ListView1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ListView1.FullRowSelect = True
         Me.ListView1.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
@@ -323,10 +323,10 @@ Partial Class frmSpiffSMARTMonitorMain
         Me.colStatus.Text = "Status"
         Me.colStatus.Width = 70
         '
-        'volValue
+        'colValue
         '
-        Me.volValue.Text = "Value"
-        Me.volValue.Width = 40
+        Me.colValue.Text = "Value"
+        Me.colValue.Width = 40
         '
         'colWorst
         '
@@ -564,7 +564,7 @@ Partial Class frmSpiffSMARTMonitorMain
     Friend WithEvents colID As System.Windows.Forms.ColumnHeader
     Friend WithEvents colDescription As System.Windows.Forms.ColumnHeader
     Friend WithEvents colStatus As System.Windows.Forms.ColumnHeader
-    Friend WithEvents volValue As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colValue As System.Windows.Forms.ColumnHeader
     Friend WithEvents colWorst As System.Windows.Forms.ColumnHeader
     Friend WithEvents colThreshold As System.Windows.Forms.ColumnHeader
     Friend WithEvents colRaw1 As System.Windows.Forms.ColumnHeader

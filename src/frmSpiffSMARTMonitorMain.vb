@@ -357,9 +357,9 @@ Public Class frmSpiffSMARTMonitorMain
             If Not colMachines.Contains(sMachine) Then
                 If lAllowedNumberOfClients > colMachines.Count Then
                     Try
-                        Dim oMachine As New Machine
-                        oMachine.MachineName = sMachine
-                        colMachines.Add(oMachine, sMachine)
+                        Dim oNewMachine As New Machine
+                        oNewMachine.MachineName = sMachine
+                        colMachines.Add(oNewMachine, sMachine)
                     Catch ex As Exception
                     End Try
                 Else
@@ -368,11 +368,11 @@ Public Class frmSpiffSMARTMonitorMain
                 End If
             End If
 
-            Dim oMachineAlt As Machine = colMachines(sMachine)
+            Dim oMachine As Machine = colMachines(sMachine)
 
             'If NOT CurrentHistoryItem has same timestamp as aHistoryItem
-            If oMachineAlt.colDriveInfoHistory.Count > 0 Then
-                Dim oCurrentHistoryItem As HistoryItem = oMachineAlt.colDriveInfoHistory.Item(oMachineAlt.colDriveInfoHistory.Count)
+            If oMachine.colDriveInfoHistory.Count > 0 Then
+                Dim oCurrentHistoryItem As HistoryItem = oMachine.colDriveInfoHistory.Item(oMachine.colDriveInfoHistory.Count)
                 If oCurrentHistoryItem.Timestamp >= aHistoryItem.Timestamp Then
                     'reject this item
                     GoTo ExitNow
@@ -384,8 +384,8 @@ Public Class frmSpiffSMARTMonitorMain
             'And WE ARE NEVER GOING TO DISPLAY AGAIN
             'NULL SMARTDATA, NULL SMARTTHRESHOLDS, NULL SMARTATTRIBUTE.DESCRIPTIONLONG
 
-            If oMachineAlt.colDriveInfoHistory.Count > 0 Then
-                Dim oCurrentHistoryItem As HistoryItem = oMachineAlt.colDriveInfoHistory.Item(oMachineAlt.colDriveInfoHistory.Count) 'get current record
+            If oMachine.colDriveInfoHistory.Count > 0 Then
+                Dim oCurrentHistoryItem As HistoryItem = oMachine.colDriveInfoHistory.Item(oMachine.colDriveInfoHistory.Count) 'get current record
 
                 For Each oPhysicalDiskItem As DriveInformation.PhysicalDisk In oCurrentHistoryItem.DriveInfo.PhysicalDiskItems
                     oPhysicalDiskItem.SMARTData = Nothing
@@ -403,24 +403,24 @@ Public Class frmSpiffSMARTMonitorMain
             Utility.ProcessCustomAlarmSettings(colCustomMachineAlarms, aHistoryItem)
 
             'ADD THIS TO COLLECTION AS MOST RECENT RECORD
-            oMachineAlt.colDriveInfoHistory.Add(aHistoryItem)
+            oMachine.colDriveInfoHistory.Add(aHistoryItem)
 
             Try
-                oMachineAlt.LastestItemNeedsPainting = True
+                oMachine.LastestItemNeedsPainting = True
             Catch ex As Exception
             End Try
 
-            oMachineAlt.TimestampLastHistoryAdded = Now
+            oMachine.TimestampLastHistoryAdded = Now
 
-            oMachineAlt.HasSMARTAdvisory = aHistoryItem.HasSMARTAdvisory
-            oMachineAlt.HasSMARTPreFailure = aHistoryItem.HasSMARTPreFailure
-            oMachineAlt.AlarmFingerprint = aHistoryItem.AlarmFingerprint
+            oMachine.HasSMARTAdvisory = aHistoryItem.HasSMARTAdvisory
+            oMachine.HasSMARTPreFailure = aHistoryItem.HasSMARTPreFailure
+            oMachine.AlarmFingerprint = aHistoryItem.AlarmFingerprint
 
 
             Try
                 'PRUNE IF HISTORY IS TOO LONG 
-                Do While oMachineAlt.colDriveInfoHistory.Count > My.Settings.NumberOfSamplesToKeep
-                    oMachineAlt.colDriveInfoHistory.Remove(1)
+                Do While oMachine.colDriveInfoHistory.Count > My.Settings.NumberOfSamplesToKeep
+                    oMachine.colDriveInfoHistory.Remove(1)
                 Loop
             Catch ex As Exception
             End Try
@@ -841,13 +841,13 @@ ExitNow:
         'FIND SMART ATTRIBUTE
         For Each oHistoryItem As HistoryItem In oMachine.colDriveInfoHistory
             'DISPLAY THE ATTRIBUTES FOR THIS MACHINE, NONE WHEN THE ITEM CAME WITHOUT MACHINE INFORMATION
-            For Each oSMARTAttribute As MachineInformation.MachineAttribute In If(oHistoryItem.MachineInfo IsNot Nothing, oHistoryItem.MachineInfo.Attributes, New List(Of MachineInformation.MachineAttribute))
-                If Me.SelectedSmartAttributeID = "" + oSMARTAttribute.ID.ToString Then
+            For Each oMachineAttribute As MachineInformation.MachineAttribute In If(oHistoryItem.MachineInfo IsNot Nothing, oHistoryItem.MachineInfo.Attributes, New List(Of MachineInformation.MachineAttribute))
+                If Me.SelectedSmartAttributeID = "" + oMachineAttribute.ID.ToString Then
 
                     'ITERATE BY SET OF ITEMS
                     If Not bAddedCharttitleTag Then
                         'ADD CHART TITLES
-                        Dim sChartTitle As String = "Machine " + oHistoryItem.MachineName + " Attribute " + oSMARTAttribute.ID.ToString + " " + oSMARTAttribute.Description
+                        Dim sChartTitle As String = "Machine " + oHistoryItem.MachineName + " Attribute " + oMachineAttribute.ID.ToString + " " + oMachineAttribute.Description
                         sChartTitle = sChartTitle.Replace("'", "")
                         sChartXML += "<chart caption='" + sChartTitle + "' labelDisplay='Rotate' slantLabels='1' labelStep='<labelstep>' showValues='0' canvasPadding='10' anchorAlpha='70'>"
 
@@ -867,9 +867,9 @@ ExitNow:
                     End If
 
                     sChartCategories += "<category label='" + oHistoryItem.Timestamp.ToShortTimeString + "' />"
-                    sChartDataset1 += "<set value='" + oSMARTAttribute.RawWord1.ToString + "' />"
-                    sChartDataset2 += "<set value='" + oSMARTAttribute.RawWord2.ToString + "' />"
-                    sChartDataset3 += "<set value='" + oSMARTAttribute.RawWord3.ToString + "' />"
+                    sChartDataset1 += "<set value='" + oMachineAttribute.RawWord1.ToString + "' />"
+                    sChartDataset2 += "<set value='" + oMachineAttribute.RawWord2.ToString + "' />"
+                    sChartDataset3 += "<set value='" + oMachineAttribute.RawWord3.ToString + "' />"
                     Exit For
                 End If
             Next
@@ -1213,8 +1213,8 @@ ExitNow:
                 If e.Button = Windows.Forms.MouseButtons.Right Then
                     ContextMenuStripMachine.Tag = oLVI.Text
                     Try
-                        Dim oMachineAlt As Machine = colMachines(ContextMenuStripMachine.Tag)
-                        Me.IgnoreAlarmsToolStripMenuItem.Checked = oMachineAlt.IgnoreAlarms
+                        Dim oMachine As Machine = colMachines(ContextMenuStripMachine.Tag)
+                        Me.IgnoreAlarmsToolStripMenuItem.Checked = oMachine.IgnoreAlarms
                         Me.RebootToolStripMenuItem.Enabled = (ContextMenuStripMachine.Tag <> Environment.MachineName)
                         Me.ClearToolStripMenuItem.Enabled = (ContextMenuStripMachine.Tag <> Environment.MachineName)
                         Me.HideToolStripMenuItem.Enabled = (ContextMenuStripMachine.Tag <> Environment.MachineName)
@@ -1234,8 +1234,8 @@ ExitNow:
         bSemaphore = True
         Try
             Do While colInboundHistoryItems.Count > 0
-                Dim oItemI As HistoryItem = colInboundHistoryItems(1)
-                AddHistoryItem(oItemI)
+                Dim oHistoryItem As HistoryItem = colInboundHistoryItems(1)
+                AddHistoryItem(oHistoryItem)
                 colInboundHistoryItems.Remove(1)
             Loop
         Catch ex As Exception
@@ -1295,9 +1295,9 @@ ExitNow:
     Private Sub IgnoreAlarmsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IgnoreAlarmsToolStripMenuItem.Click
 
         Try
-            Dim oMachineAlt As Machine = colMachines.Item(ContextMenuStripMachine.Tag)
-            oMachineAlt.IgnoreAlarms = Not oMachineAlt.IgnoreAlarms
-            If oMachineAlt.IgnoreAlarms = True Then
+            Dim oMachine As Machine = colMachines.Item(ContextMenuStripMachine.Tag)
+            oMachine.IgnoreAlarms = Not oMachine.IgnoreAlarms
+            If oMachine.IgnoreAlarms = True Then
                 Dim dictCommands As New Dictionary(Of String, Object)
                 dictCommands.Add("IGNOREALARMSON", ContextMenuStripMachine.Tag)
                 SendCommandsToServiceByMachineName(Environment.MachineName, dictCommands)
@@ -1326,15 +1326,15 @@ ExitNow:
 
     End Sub
     Private Sub HideToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HideToolStripMenuItem.Click
-        Dim oMachineAlt As Machine
+        Dim oMachine As Machine
         Try
-            oMachineAlt = colMachines.Item(ContextMenuStripMachine.Tag)
-            oMachineAlt.IgnoreAlarms = True
+            oMachine = colMachines.Item(ContextMenuStripMachine.Tag)
+            oMachine.IgnoreAlarms = True
             Dim dictCommands As New Dictionary(Of String, Object)
             dictCommands.Add("IGNOREALARMSON", ContextMenuStripMachine.Tag)
             dictCommands.Add("HIDEON", ContextMenuStripMachine.Tag)
             SendCommandsToServiceByMachineName(Environment.MachineName, dictCommands)
-            oMachineAlt.Hidden = True
+            oMachine.Hidden = True
             SelectedMachineName = Environment.MachineName
             timerUpdateMachines.Interval = 100
         Catch ex As Exception
@@ -1348,9 +1348,9 @@ ExitNow:
             dictCommands.Add("HIDEOFFALL", ContextMenuStripMachine.Tag)
             SendCommandsToServiceByMachineName(Environment.MachineName, dictCommands)
 
-            For Each oMachineAlt As Machine In colMachines
-                If oMachineAlt.Hidden Then
-                    oMachineAlt.Hidden = False
+            For Each oMachine As Machine In colMachines
+                If oMachine.Hidden Then
+                    oMachine.Hidden = False
                 End If
             Next
             timerUpdateMachines.Interval = 100
